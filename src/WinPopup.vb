@@ -97,7 +97,7 @@ Imports System.ComponentModel
 <LocalizableAttribute(True)> _
     Public Property WinPopupAutoShow() As Boolean
         Get
-            Return AutoVer
+            Return Me.Visible
         End Get
         Set(ByVal Value As Boolean)
             Me.Visible = Value
