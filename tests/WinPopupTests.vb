@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 Public Class WinPopupTests
 
     Private Const LicenceTitle As String = "by autor@correo.example"
