@@ -2,15 +2,16 @@ Public Class WinPopupTests
 
     Private Const LicenceTitle As String = "by autor@correo.example"
 
-    ' Puts a new WinPopup on a Form and shows it, as a host program does.
-    Private Shared Function Shown(ByRef form As Form) As WinPopup.WinPopup
-        form = New Form()
-        Dim popup As New WinPopup.WinPopup()
-        form.Controls.Add(popup)
-        form.Show()
-        Application.DoEvents()
-        Return popup
-    End Function
+    ' Puts a new WinPopup on a Form and shows it, as a host program does, then runs the test on it.
+    Private Shared Sub OnShownForm(ByVal test As Action(Of WinPopup.WinPopup))
+        Using form As New Form()
+            Dim popup As New WinPopup.WinPopup()
+            form.Controls.Add(popup)
+            form.Show()
+            Application.DoEvents()
+            test(popup)
+        End Using
+    End Sub
 
     ' Lets the form's messages and timers run until done() holds or the milliseconds pass.
     Private Shared Function Pump(ByVal done As Func(Of Boolean), ByVal milliseconds As Integer) As Boolean
@@ -25,9 +26,7 @@ Public Class WinPopupTests
 
     <Fact>
     Public Sub ShowsOnAFormBehindTheLicenceCheck()
-        Dim form As Form = Nothing
-        Dim popup = Shown(form)
-        Try
+        OnShownForm(Sub(popup)
             Assert.True(popup.Visible)
             Assert.Equal(New Size(230, 100), popup.Size)
             Assert.True(popup.Controls("Cerrar").Enabled)
@@ -37,16 +36,12 @@ Public Class WinPopupTests
             popup.Refresh()
             Application.DoEvents()
             Assert.Equal(LicenceTitle, popup.WinPopupTitulo)
-        Finally
-            form.Dispose()
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub SlidesInFrom22To100AndAgain()
-        Dim form As Form = Nothing
-        Dim popup = Shown(form)
-        Try
+        OnShownForm(Sub(popup)
             Dim heights As New List(Of Integer)
             AddHandler popup.SizeChanged, Sub() heights.Add(popup.Height)
             For slide = 1 To 2
@@ -57,9 +52,7 @@ Public Class WinPopupTests
                 Assert.Equal(Enumerable.Range(12, 39).Select(Function(i) i * 2), heights)
                 Assert.Equal(New Size(230, 100), popup.Size)
             Next
-        Finally
-            form.Dispose()
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
@@ -75,9 +68,7 @@ Public Class WinPopupTests
 
     <Fact>
     Public Sub AutoHideHidesOnceAfterItsSpeedAndCanBeCancelled()
-        Dim form As Form = Nothing
-        Dim popup = Shown(form)
-        Try
+        OnShownForm(Sub(popup)
             popup.WinPopupAutoHideSpeed = 300
             Dim clock = Diagnostics.Stopwatch.StartNew()
             popup.WinPopupAutoHide = True
@@ -92,25 +83,19 @@ Public Class WinPopupTests
             popup.Esconder(False)
             Pump(Function() False, 600)
             Assert.True(popup.Visible)
-        Finally
-            form.Dispose()
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
     Public Sub ClickOnCerrarHides()
-        Dim form As Form = Nothing
-        Dim popup = Shown(form)
-        Try
+        OnShownForm(Sub(popup)
             Dim cerrar = popup.Controls("Cerrar")
             Dim wndProc = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
             For Each code In {&H201, &H202} ' WM_LBUTTONDOWN, WM_LBUTTONUP
                 wndProc.Invoke(cerrar, {Message.Create(cerrar.Handle, code, New IntPtr(1), New IntPtr(&H50005))})
             Next
             Assert.False(popup.Visible)
-        Finally
-            form.Dispose()
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
@@ -124,18 +109,14 @@ Public Class WinPopupTests
 
     <Fact>
     Public Sub AutoShowHidesAndShows()
-        Dim form As Form = Nothing
-        Dim popup = Shown(form)
-        Try
+        OnShownForm(Sub(popup)
             popup.WinPopupAutoShow = False
             Assert.False(popup.Visible)
             Assert.False(popup.WinPopupAutoShow)
             popup.WinPopupAutoShow = True
             Assert.True(popup.Visible)
             Assert.True(popup.WinPopupAutoShow)
-        Finally
-            form.Dispose()
-        End Try
+        End Sub)
     End Sub
 
     <Fact>
