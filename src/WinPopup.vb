@@ -61,7 +61,7 @@ Imports System.ComponentModel
             Return Me.Titulo.Text
         End Get
         Set(ByVal Value As String)
-            Me.Titulo.Text() = Value.Replace("\", "\\").Replace("""", "\""")
+            Me.Titulo.Text() = Value
         End Set
     End Property
     <CategoryAttribute("Appearance")> _
@@ -74,7 +74,7 @@ Imports System.ComponentModel
             Return Me.Fondo.Text()
         End Get
         Set(ByVal Value As String)
-            Me.Fondo.Text() = Value.Replace("\", "\\").Replace("""", "\""")
+            Me.Fondo.Text() = Value
         End Set
 
     End Property

@@ -99,12 +99,12 @@ Public Class WinPopupTests
     End Sub
 
     <Fact>
-    Public Sub TitleAndMessageEscapeBackslashesAndQuotes()
+    Public Sub TitleAndMessageKeepBackslashesAndQuotes()
         Dim popup As New WinPopup.WinPopup()
         popup.WinPopupTitulo = "C:\a ""b"""
         popup.WinPopupMensaje = "\"""
-        Assert.Equal("C:\\a \""b\""", popup.WinPopupTitulo)
-        Assert.Equal("\\\""", popup.WinPopupMensaje)
+        Assert.Equal("C:\a ""b""", popup.WinPopupTitulo)
+        Assert.Equal("\""", popup.WinPopupMensaje)
     End Sub
 
     <Fact>
