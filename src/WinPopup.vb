@@ -39,7 +39,7 @@ Imports System.ComponentModel
     End Property
     <CategoryAttribute("Appearance")> _
     <BrowsableAttribute(True)> _
-    <DefaultValue(30)> _
+    <DefaultValue(25)> _
     <LocalizableAttribute(True)> _
        <Description("Velocidad con la cual aparece el mensaje, en milisegundos")> _
      Public Property WinPopupGosthSpeed() As Integer
@@ -79,7 +79,7 @@ Imports System.ComponentModel
 
     End Property
     <BrowsableAttribute(True)> _
-<DefaultValue(True)> _
+<DefaultValue(False)> _
 <LocalizableAttribute(True)> _
 <CategoryAttribute("Appearance")> _
 <Description("Determina si el cuadro de mensajes se oculta automáticamente")> _

@@ -72,6 +72,7 @@ Public Class WinPopupTests
             popup.WinPopupAutoHideSpeed = 300
             Dim clock = Diagnostics.Stopwatch.StartNew()
             popup.WinPopupAutoHide = True
+            Assert.True(ComponentModel.TypeDescriptor.GetProperties(popup)("WinPopupAutoHide").ShouldSerializeValue(popup))
             Assert.True(Pump(Function() Not popup.Visible, 3000))
             Assert.InRange(clock.ElapsedMilliseconds, 250, 3000)
             Assert.False(popup.WinPopupAutoHide)
