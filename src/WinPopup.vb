@@ -1,7 +1,6 @@
 Imports System.ComponentModel
 <ToolboxBitmap(GetType(WinPopup), "Icono.bmp")> Public Class WinPopup
 
-    Private AutoVer As Boolean = False
     Dim altura As Integer = 22
     Dim ver As Boolean = True
 
