@@ -27,13 +27,13 @@ Imports System.ComponentModel
     End Enum
     Public Property WinPopupGosth() As Boolean
         Get
-            Return Timer.Enabled()
+            Return Timer.Enabled
         End Get
         Set(ByVal Value As Boolean)
             ' The reset must come before enabling, otherwise a second slide would resume from the
             ' last height and stop at once.
             altura = 22 ' necesita q los controles entren con 22 pixels.
-            Timer.Enabled() = Value
+            Timer.Enabled = Value
         End Set
     End Property
     <CategoryAttribute("Appearance")> _
@@ -43,11 +43,11 @@ Imports System.ComponentModel
        <Description("Velocidad con la cual aparece el mensaje, en milisegundos")> _
      Public Property WinPopupGosthSpeed() As Integer
         Get
-            Return Timer.Interval()
+            Return Timer.Interval
         End Get
         Set(ByVal Value As Integer)
             ' A Windows Forms Timer rejects intervals below 1 with ArgumentOutOfRangeException.
-            Timer.Interval() = Value
+            Timer.Interval = Value
         End Set
     End Property
     <CategoryAttribute("Appearance")> _
@@ -60,7 +60,7 @@ Imports System.ComponentModel
             Return Me.Titulo.Text
         End Get
         Set(ByVal Value As String)
-            Me.Titulo.Text() = Value
+            Me.Titulo.Text = Value
         End Set
     End Property
     <CategoryAttribute("Appearance")> _
@@ -70,10 +70,10 @@ Imports System.ComponentModel
    <Description("Mensaje que se va a desplegar en el cuadro de mensajes")> _
    Public Property WinPopupMensaje() As String
         Get
-            Return Me.Fondo.Text()
+            Return Me.Fondo.Text
         End Get
         Set(ByVal Value As String)
-            Me.Fondo.Text() = Value
+            Me.Fondo.Text = Value
         End Set
 
     End Property
@@ -84,7 +84,7 @@ Imports System.ComponentModel
 <Description("Determina si el cuadro de mensajes se oculta automáticamente")> _
     Public Property WinPopupAutoHide() As Boolean
         Get
-            Return Elapset.Enabled()
+            Return Elapset.Enabled
         End Get
         Set(ByVal Value As Boolean)
             Esconder(Value)
@@ -112,7 +112,7 @@ Imports System.ComponentModel
         End Get
         Set(ByVal Value As Integer)
             ' Values below 1 are rejected here in the same way.
-            Elapset.Interval() = Value
+            Elapset.Interval = Value
         End Set
     End Property
     Private Sub Elapset_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Elapset.Tick
